@@ -1,0 +1,65 @@
+Public Class ConversionUtils
+    Public Shared Function SecureConvertDateTime([date] As String, time As String) As DateTime
+        Dim dateTime = DateTime.MinValue
+
+        ' Date codes are yyyyMMdd and must be 8 characters. Anything else, or an empty time, gives
+        ' DateTime.MinValue instead of an exception.
+        If Not String.IsNullOrEmpty([date]) AndAlso Not String.IsNullOrEmpty(time) AndAlso [date].Length = 8 AndAlso time.Length >= 1 Then
+            dateTime = ConvertDateTime([date], time)
+        End If
+
+        Return dateTime
+    End Function
+
+    Public Shared Function ConvertDateTime([date] As String, time As String) As DateTime
+        If [date].Length <> 8 Then
+            Return DateTime.MinValue
+        End If
+
+        Dim year = Integer.Parse([date].Substring(0, 4))
+        Dim month = Integer.Parse([date].Substring(4, 2))
+        Dim day = Integer.Parse([date].Substring(6, 2))
+        Dim hours = 0
+        Dim minutes = 0
+        Dim seconds = 0
+
+        ' Five- or six-digit times are HHmmss, and a five-digit time has lost its leading zero:
+        ' "93000" becomes "093000", which is 09:30:00.
+        If time.Length >= 5 Then
+            If time.Length = 5 Then
+                time = "0" & time
+            End If
+            hours = Integer.Parse(time.Substring(0, 2))
+            minutes = Integer.Parse(time.Substring(2, 2))
+            seconds = Integer.Parse(time.Substring(4, 2))
+        ElseIf time.Length >= 1 Then
+            If time.Length = 1 Then
+                time = "0" & time
+            End If
+            hours = Integer.Parse(time.Substring(0, 2))
+            minutes = "00"
+            seconds = "00"
+        End If
+
+        Dim dateTime = New DateTime(year, month, day, hours, minutes, seconds)
+
+        Return dateTime
+    End Function
+
+    Public Shared Function GetTimeFromDateTime(dateTime As DateTime) As String
+        ' MinValue is written as "0", which SecureConvertDateTime maps back to MinValue.
+        If dateTime <> DateTime.MinValue Then
+            Return dateTime.ToString("HHmmss")
+        Else
+            Return "0"
+        End If
+    End Function
+
+    Public Shared Function GetDateFromDateTime(dateTime As DateTime) As String
+        If dateTime <> DateTime.MinValue Then
+            Return dateTime.ToString("yyyyMMdd")
+        Else
+            Return "0"
+        End If
+    End Function
+End Class
