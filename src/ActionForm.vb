@@ -6,7 +6,7 @@ Partial Class ActionForm
 
     Dim _ShowReportForm As Boolean = False
 
-    Dim _ActionCodes As List(Of OlCode) = Nothing
+    Dim _ActionCodes As List(Of ActionCode) = Nothing
 
     Dim _AppointmentItem As AppointmentItem = Nothing
 
@@ -67,6 +67,29 @@ End Sub
         Dim action As OlAction = New OlAction(_AppointmentItem)
         action.EstSynchronisee = False
 
+
+    End Sub
+
+    ''' <summary>
+    ''' Lists the cached action codes by label, in the order of _ActionCodes, and selects the
+    ''' appointment's current code.
+    ''' </summary>
+    Private Sub ActionForm_FormRegionShowing(sender As Object, e As EventArgs) Handles Me.FormRegionShowing
+
+        _AppointmentItem = TryCast(Me.OutlookItem, AppointmentItem)
+        _ActionCodes = New List(Of ActionCode)(If(CachedDataManager.GetInstance().ActionsCodes, New ActionCode() {}))
+        lstboxType.Items.AddRange(_ActionCodes.Select(Function(c) CObj(c.Libelle)).ToArray())
+
+        Dim currentCode As String = New OlAction(_AppointmentItem).CodeAction
+        lstboxType.SelectedIndex = _ActionCodes.FindIndex(Function(c) c.Code = currentCode)
+
+        AddHandler _AppointmentItem.Write, AddressOf ItemEvents_Write
+
+    End Sub
+
+    Private Sub ActionForm_FormRegionClosed(sender As Object, e As EventArgs) Handles Me.FormRegionClosed
+
+        RemoveHandler _AppointmentItem.Write, AddressOf ItemEvents_Write
 
     End Sub
 

@@ -195,7 +195,7 @@ Partial Public Class ContactErpForm
     Public Class ContactErpFormFactory
         Implements Microsoft.Office.Tools.Outlook.IFormRegionFactory
 
-        Public Event FormRegionInitializing As Microsoft.Office.Tools.Outlook.FormRegionInitializingEventHandler
+        Public Event FormRegionInitializing As Microsoft.Office.Tools.Outlook.FormRegionInitializingEventHandler Implements Microsoft.Office.Tools.Outlook.IFormRegionFactory.FormRegionInitializing
 
         Private _Manifest As Microsoft.Office.Tools.Outlook.FormRegionManifest
 

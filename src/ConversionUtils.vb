@@ -1,6 +1,6 @@
 Public Class ConversionUtils
     Public Shared Function SecureConvertDateTime([date] As String, time As String) As DateTime
-        Dim dateTime = DateTime.MinValue
+        Dim dateTime As DateTime = DateTime.MinValue
 
         ' Date codes are yyyyMMdd and must be 8 characters. Anything else, or an empty time, gives
         ' DateTime.MinValue instead of an exception.
@@ -13,7 +13,7 @@ Public Class ConversionUtils
 
     Public Shared Function ConvertDateTime([date] As String, time As String) As DateTime
         If [date].Length <> 8 Then
-            Return DateTime.MinValue
+            Return Date.MinValue
         End If
 
         Dim year = Integer.Parse([date].Substring(0, 4))

@@ -12,7 +12,7 @@ Partial Public NotInheritable Class EurekaAddIn
     ''' Falls back to a new WindowsFormsSynchronizationContext when the current thread has none, so
     ''' the field is never Nothing.
     ''' </summary>
-    Private SynchronizationContext As Global.System.Threading.SynchronizationContext = If(Global.System.Threading.SynchronizationContext.Current, New Global.System.Windows.Forms.WindowsFormsSynchronizationContext())
+    Friend SynchronizationContext As Global.System.Threading.SynchronizationContext = If(Global.System.Threading.SynchronizationContext.Current, New Global.System.Windows.Forms.WindowsFormsSynchronizationContext())
 
     Private _InspectorWrappersValue As New Dictionary(Of Microsoft.Office.Interop.Outlook.Inspector, InspectorWrapper)
 
@@ -60,8 +60,19 @@ Partial Public NotInheritable Class EurekaAddIn
 
 #Region "EVENEMENTS"
 
-    Public Sub Inspectors_NewInspector(Inspector As Microsoft.Office.Interop.Outlook.Inspector) Handles _Inspectors.NewInspector
+    Private Sub EurekaAddIn_Startup(sender As Object, e As EventArgs) Handles Me.Startup
+        Me._Inspectors = Me.Application.Inspectors
+        Me._Explorers = Me.Application.Explorers
+        Me._CurrentExplorer = Me.Application.ActiveExplorer()
+    End Sub
 
+    ''' <summary>
+    ''' A mail opened in an inspector gets its wrapper, and with it the add-in's task pane.
+    ''' </summary>
+    Public Sub Inspectors_NewInspector(Inspector As Microsoft.Office.Interop.Outlook.Inspector) Handles _Inspectors.NewInspector
+        If TypeOf Inspector.CurrentItem Is Microsoft.Office.Interop.Outlook.MailItem Then
+            Me._InspectorWrappersValue.Add(Inspector, New InspectorWrapper(Inspector))
+        End If
     End Sub
 
     Public Sub CurrentExplorer_Event() Handles _CurrentExplorer.FolderSwitch

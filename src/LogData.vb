@@ -11,3 +11,9 @@ End Class
     <DataMember(Name:="date")> Public Property [Date] As String
     <DataMember(Name:="success")> Public Property Success As Boolean
 End Class
+
+Public Enum LogDataType
+    Synch
+    Login
+    [Error]
+End Enum

@@ -49,7 +49,7 @@ Public Class OlCompteRendu
     ''' </summary>
     Public Sub Update(ByVal compteRendu As Texte)
         If compteRendu IsNot Nothing Then
-            Me.Texte = compteRendu.gn
+            Me.Texte = compteRendu.Texte
             Me.DateCreation = ConversionUtils.SecureConvertDateTime(compteRendu.DateCreation, compteRendu.HeureCreation)
             Me.DateModification = ConversionUtils.SecureConvertDateTime(compteRendu.DateModification, compteRendu.HeureModification)
             ' The property setters leave the item unsaved; this Save is what persists all three
@@ -71,7 +71,7 @@ Public Class OlCompteRendu
             .HeureCreation = ConversionUtils.GetTimeFromDateTime(cru.DateCreation),
             .DateModification = ConversionUtils.GetDateFromDateTime(cru.DateModification),
             .HeureModification = ConversionUtils.GetTimeFromDateTime(cru.DateModification),
-            .gn = cru.Texte
+            .Texte = cru.Texte
             }
         Return compteRendu
     End Function

@@ -49,6 +49,31 @@ Partial Public Class ReportForm
         Init()
     End Sub
 
+    ''' <summary>
+    ''' Takes the appointment once and fills the report box the first time only, so that typing is
+    ''' kept; subject, type and client are shown again on every call, as they may change meanwhile.
+    ''' </summary>
+    Private Sub Init()
+        If _AppointmentItem Is Nothing Then
+            _AppointmentItem = TryCast(Me.OutlookItem, Outlook.AppointmentItem)
+            txtRichBox.Text = New OlCompteRendu(_AppointmentItem).Texte
+            AddHandler _AppointmentItem.Write, AddressOf ItemEvents_Write
+        End If
+
+        Dim action As New OlAction(_AppointmentItem)
+        Dim codeAction As String = action.CodeAction
+        Dim code As ActionCode = If(CachedDataManager.GetInstance().ActionsCodes, New ActionCode() {}).FirstOrDefault(Function(c) c.Code = codeAction)
+        txtObject.Text = _AppointmentItem.Subject
+        txtType.Text = If(code Is Nothing, String.Empty, code.Libelle)
+        txtNomClient.Text = action.NomClient
+    End Sub
+
+    Private Sub CompteRenduForm_FormRegionClosed(sender As Object, e As EventArgs)
+        If _AppointmentItem IsNot Nothing Then
+            RemoveHandler _AppointmentItem.Write, AddressOf ItemEvents_Write
+        End If
+    End Sub
+
     'try to save report for each modification => too complex
     Private Sub ItemEvents_Write(ByRef Cancel As Boolean)
         Dim co As New OlCompteRendu(_AppointmentItem) With {.Texte = _ReportText}

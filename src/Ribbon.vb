@@ -258,7 +258,10 @@ Public Class Ribbon
     ''' </summary>
     Private Function GetWindowHandle()
         Dim outlookApplication As Outlook.Application = Globals.EurekaAddIn.Application
-        Return New WindowHandle(System.Diagnostics.Process.GetCurrentProcess().MainWindowHandle)
+        Dim handle As IntPtr = System.Diagnostics.Process.GetCurrentProcess().MainWindowHandle
+        ' Without a main window (Mono gives 0), the dialogs are shown without an owner.
+        If handle = IntPtr.Zero Then Return Nothing
+        Return New WindowHandle(handle)
     End Function
 
 End Class

@@ -72,7 +72,7 @@ Public Class Synchro
     ''' assigned as soon as Send returns.
     ''' </summary>
     Private Shared Sub SendMessageMT(ByVal callback As SendOrPostCallback)
-        EurekaAddInController.SynchronizationContext.Send(callback, Nothing)
+        Globals.EurekaAddIn.SynchronizationContext.Send(callback, Nothing)
     End Sub
 
     Private Shared Sub CallOlActionUpdate(pAction As Action,
@@ -140,7 +140,7 @@ Public Class Synchro
                             If (wActionTexte IsNot Nothing) Then
                                 ' The ERP note (type COF) replaces the action text before Update,
                                 ' so Outlook shows the ERP note.
-                                pAction.Text = wActionTexte.Text
+                                pAction.Text = wActionTexte.Texte
                             End If
 
                             ' Update du compte-rendu
@@ -679,7 +679,7 @@ Public Class Synchro
                             Dim wNote As New Texte()
                             wNote.NumeroAction = wAction2.NumAction
                             wNote.Type = "COF" ' NOTE
-                            wNote.Text = wAction2.Text
+                            wNote.Texte = wAction2.Text
                             If wNoteAuraitChangeDansERP Then
                                 WebServicesErp.UpdateCompteRendu(serverName, wNote)
                             Else

@@ -50,3 +50,14 @@ Public Class SynchronizationMessages
     End Function
 
 End Class
+
+''' <summary>
+''' The phase ids that Synchro raises with OnProgress.
+''' </summary>
+Public Enum SynchronizationStep
+    TasksRetreiving = 0
+    SalesInitiativesSynchronization = 1
+    SalesInitiativesRetreiving = 2
+    CustomersRetreiving = 3
+    CustomersSynchronization = 4
+End Enum

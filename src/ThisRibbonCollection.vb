@@ -6,6 +6,10 @@ Partial Friend NotInheritable Class Globals
 
     Private Shared _ThisRibbonCollection As ThisRibbonCollection
 
+    Private Shared _EurekaAddIn As EurekaAddIn
+
+    Private Shared _ThisFormRegionCollection As ThisFormRegionCollection
+
     Private Sub New()
     End Sub
 

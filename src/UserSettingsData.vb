@@ -28,3 +28,15 @@ Imports System.Runtime.Serialization
     <DataMember(Name:="emails_moveaftersaveineurekafolder")> Public Property EmailsMoveAfterSaveInEurekaFolder As String
     <DataMember(Name:="emails_openaftersaveineureka")> Public Property EmailsOpenAfterSaveInEureka As Boolean
 End Class
+
+Public Enum SynchronizationRange
+    synch15Days
+    synch3Months
+    synchAll
+End Enum
+
+<Flags> Public Enum SettingsFlags
+    CRM = 1
+    PlanningInterne = 2
+    ActionsCommerciales = 4
+End Enum

@@ -217,7 +217,7 @@ Public Class WebServicesErp
     End Function
 
 
-    Public Shared Function AddAction(serverName As String, action As Objets.Erp.Action) As ResponseAddAction
+    Public Shared Function AddAction(serverName As String, action As Action) As ResponseAddAction
         ' In Visual Basic, Nothing compares equal to String.Empty, so a missing code, subject or
         ' client number also counts as incomplete. Such actions are logged with their start date
         ' and time and are not sent.
@@ -231,7 +231,7 @@ Public Class WebServicesErp
         ' The representative code from the last Login overwrites whatever the caller set, and the
         ' passed action is changed in place.
         action.CodeRepresentant = _CREP
-        Dim body As String = JSON.Serialize(Of Objets.Erp.Action)(action)
+        Dim body As String = JSON.Serialize(Of Action)(action)
 
         Try
             Return JSON.Deserialize(Of ResponseAddAction)(RestWebService.Request(url, "POST", "application/json", _UUID, body))
@@ -242,13 +242,13 @@ Public Class WebServicesErp
         Return Nothing
     End Function
 
-    Public Shared Function AddActions(serverName As String, actions() As Objets.Erp.Action) As ResponseAddActions
+    Public Shared Function AddActions(serverName As String, actions() As Action) As ResponseAddActions
         ' These literal paths equal the constants used by the single-action calls plus "s" for the
         ' batch versions.
         Dim url As String = serverName & "/actions"
-        Dim myActions As New List(Of Objets.Erp.Action)
+        Dim myActions As New List(Of Action)
 
-        For Each action As Objets.Erp.Action In actions
+        For Each action As Action In actions
             ' Incomplete actions are logged and left out. If every action is incomplete, an empty
             ' gl array is still posted.
             If (action.CodeAction = String.Empty Or action.ObjetRelance = String.Empty Or action.NumClient = String.Empty) Then
@@ -261,11 +261,11 @@ Public Class WebServicesErp
 
         Next
 
-        Dim actionsData As Objets.Erp.Actions
-        actionsData = New Objets.Erp.Actions
-        actionsData.gl = myActions.ToArray
+        Dim actionsData As Actions
+        actionsData = New Actions
+        actionsData.Actions = myActions.ToArray
 
-        Dim body As String = JSON.Serialize(Of Objets.Erp.Actions)(actionsData)
+        Dim body As String = JSON.Serialize(Of Actions)(actionsData)
 
         Try
             Return JSON.Deserialize(Of ResponseAddActions)(RestWebService.Request(url, "POST", "application/json", _UUID, body))
@@ -276,7 +276,7 @@ Public Class WebServicesErp
         Return Nothing
     End Function
 
-    Public Shared Function UpdateAction(serverName As String, action As Objets.Erp.Action) As ResponseAddAction
+    Public Shared Function UpdateAction(serverName As String, action As Action) As ResponseAddAction
         If (action.CodeAction = String.Empty Or action.ObjetRelance = String.Empty Or action.NumClient = String.Empty) Then
             Dim dte As DateTime = ConversionUtils.ConvertDateTime(action.DateDebut, action.HeureDebut)
             LogItemsManager.GetInstance().Log(action.ObjetRelance, dte.ToString(), action.CodeAction, action.NumClient, String.Empty)
@@ -285,7 +285,7 @@ Public Class WebServicesErp
 
         Dim url As String = serverName & "/action"
         action.CodeRepresentant = _CREP
-        Dim body As String = JSON.Serialize(Of Objets.Erp.Action)(action)
+        Dim body As String = JSON.Serialize(Of Action)(action)
 
         Try
             Return JSON.Deserialize(Of ResponseAddAction)(RestWebService.Request(url, "PUT", "application/json", _UUID, body))
@@ -297,11 +297,11 @@ Public Class WebServicesErp
     End Function
 
 
-    Public Shared Function UpdateActions(serverName As String, actions() As Objets.Erp.Action) As ResponseAddActions
+    Public Shared Function UpdateActions(serverName As String, actions() As Action) As ResponseAddActions
         Dim url As String = serverName & "/actions"
-        Dim myActions As New List(Of Objets.Erp.Action)
+        Dim myActions As New List(Of Action)
 
-        For Each action As Objets.Erp.Action In actions
+        For Each action As Action In actions
             If (action.CodeAction = String.Empty Or action.ObjetRelance = String.Empty Or action.NumClient = String.Empty) Then
                 Dim dte As DateTime = ConversionUtils.ConvertDateTime(action.DateDebut, action.HeureDebut)
                 LogItemsManager.GetInstance().Log(action.ObjetRelance, dte.ToString(), action.CodeAction, action.NumClient, String.Empty)
@@ -317,11 +317,11 @@ Public Class WebServicesErp
             End If
         Next
 
-        Dim actionsData As Objets.Erp.Actions
-        actionsData = New Objets.Erp.Actions
-        actionsData.gl = myActions.ToArray
+        Dim actionsData As Actions
+        actionsData = New Actions
+        actionsData.Actions = myActions.ToArray
 
-        Dim body As String = JSON.Serialize(Of Objets.Erp.Actions)(actionsData)
+        Dim body As String = JSON.Serialize(Of Actions)(actionsData)
 
         Try
             Return JSON.Deserialize(Of ResponseAddActions)(RestWebService.Request(url, "PUT", "application/json", _UUID, body))
@@ -390,7 +390,7 @@ Public Class WebServicesErp
         Return Nothing
     End Function
 
-    Public Shared Function AddFichier(serverName As String, fichier As Fichier, action As PriraVo.Objets.Erp.Action) As ResponseAddFichier
+    Public Shared Function AddFichier(serverName As String, fichier As Fichier, action As Action) As ResponseAddFichier
         ' 20971520 is 20 × 1024 × 1024. A Data longer than that is never sent: the action is
         ' logged with the file name and Nothing is returned.
         Dim maxAttachFileSize As Integer = 20971520

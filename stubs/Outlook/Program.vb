@@ -1,0 +1,6 @@
+Namespace OutlookHost
+    Public Module Program
+        Public Sub Main(args As String())
+        End Sub
+    End Module
+End Namespace
