@@ -238,7 +238,7 @@ Module Program
                     Convert.FromBase64String(Text(request, "data"))
                     email("files").AsArray().Add(New JsonObject From {{"filename", Text(request, "filename")}, {"type", Text(request, "type")}, {"data", Text(request, "data")}})
                     Save()
-                    Return New JsonObject From {{"success", "true"}, {"error", Nothing}, {"result", incd}}
+                    Return New JsonObject From {{"success", "true"}, {"error", Nothing}, {"result", New JsonObject From {{"incd", incd}}}}
                 Case "GET /emails"
                     Dim mailid As String = Text(criteria, "mailid")
                     Return Answer(New JsonArray(List("emails").Where(Function(m) Text(m, "mailid") = mailid).Select(Function(m) m.DeepClone()).ToArray()))
