@@ -11,11 +11,6 @@ Public Class AppointmentTests
         Return window
     End Function
 
-    Private Shared Function Prop(item As Outlook.OutlookItem, name As String) As Object
-        Dim p = item.UserProperties.Find(name)
-        Return If(p Is Nothing, Nothing, p.Value)
-    End Function
-
     <Fact>
     Public Sub NewAppointment_OpensAnEurekaAppointmentWithItsThreeRegions()
         TestHost.Run(Sub()
@@ -39,8 +34,8 @@ Public Class AppointmentTests
                          form.lstboxType.SelectedIndex = 1
                          window.SaveButton.PerformClick()
 
-                         Assert.Equal("TEL", Prop(item, "Eureka.CodeAction"))
-                         Assert.Equal("False", Prop(item, "Eureka.RdvSynchronise"))
+                         Assert.Equal("TEL", TestHost.Prop(item, "Eureka.CodeAction"))
+                         Assert.Equal("False", TestHost.Prop(item, "Eureka.RdvSynchronise"))
                          Assert.Same(TestHost.Folder("Calendrier/Eurêka"), item.Parent)
                          window.Close()
 
@@ -68,11 +63,11 @@ Public Class AppointmentTests
                          Assert.Equal({"Dupont SA"}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
 
                          list.Items(0).Checked = True
-                         Assert.Equal("1001", Prop(item, "Eureka.NumClient"))
-                         Assert.Equal("Dupont SA", Prop(item, "Eureka.NomClient"))
+                         Assert.Equal("1001", TestHost.Prop(item, "Eureka.NumClient"))
+                         Assert.Equal("Dupont SA", TestHost.Prop(item, "Eureka.NomClient"))
 
                          list.Items(0).Checked = False
-                         Assert.Equal("", Prop(item, "Eureka.NumClient"))
+                         Assert.Equal("", TestHost.Prop(item, "Eureka.NumClient"))
                          window.Close()
                      End Sub)
     End Sub
@@ -88,10 +83,10 @@ Public Class AppointmentTests
                          Assert.Equal("Réunion de chantier", DirectCast(form.Controls.Find("txtObject", True).Single(), TextBox).Text)
 
                          report.Text = "Chantier en avance."
-                         Assert.Equal("", Prop(item, "Eureka.CompteRenduTexte"))
+                         Assert.Equal("", TestHost.Prop(item, "Eureka.CompteRenduTexte"))
                          window.SaveButton.PerformClick()
 
-                         Assert.Equal("Chantier en avance.", Prop(item, "Eureka.CompteRenduTexte"))
+                         Assert.Equal("Chantier en avance.", TestHost.Prop(item, "Eureka.CompteRenduTexte"))
                          window.Close()
                      End Sub)
     End Sub

@@ -136,6 +136,25 @@ Public Module TestHost
         Return current
     End Function
 
+    ''' <summary>An appointment of the add-in in the Eurêka calendar, as a user leaves it after saving.</summary>
+    Public Function NewEurekaAppointment(subject As String, start As DateTime, numClient As String, codeAction As String) As Outlook.AppointmentItem
+        Dim item As Outlook.AppointmentItem = App.CreateItem(Outlook.OlItemType.olAppointmentItem)
+        item.Categories = OlCategory.AppointmentCategory
+        OlAction.MakeEurekaAction(item)
+        item.Subject = subject
+        item.Start = start
+        item.End = start.AddHours(1)
+        Dim action As New OlAction(item) With {.NumClient = numClient, .CodeAction = codeAction}
+        item.Move(OutlookUtils.GetAppointementFolder(OlFolders.AppointmentFolder))
+        item.Save()
+        Return item
+    End Function
+
+    Public Function Prop(item As Outlook.OutlookItem, name As String) As Object
+        Dim p = item.UserProperties.Find(name)
+        Return If(p Is Nothing, Nothing, p.Value)
+    End Function
+
     Public Function FindItem(Of T As Outlook.OutlookItem)(folderPath As String, subject As String) As T
         Return Folder(folderPath).Items.Cast(Of Outlook.OutlookItem)().OfType(Of T)().FirstOrDefault(Function(i) i.Subject = subject)
     End Function
