@@ -129,11 +129,15 @@ Namespace Microsoft.Office.Interop.Outlook
             Return inspector
         End Function
 
+        ''' <summary>Raised after each write of the store, for the windows that show it.</summary>
+        Public Event StoreChanged As EventHandler
+
         ''' <summary>Writes the whole store back to its file.</summary>
         Public Sub SaveStore()
             SyncLock _Lock
                 IO.File.WriteAllText(_Path, JsonConvert.SerializeObject(Data, Formatting.Indented))
             End SyncLock
+            RaiseEvent StoreChanged(Me, EventArgs.Empty)
         End Sub
 
         ''' <summary>Every folder of the store, depth first.</summary>
