@@ -110,7 +110,13 @@ Public Class SynchroTests
     <Fact>
     Public Sub Planning_TheUsersTasksInTheRangeBecomePlanningAppointments_ShownByTheTaskRegion()
         TestHost.Run(Sub()
+                         Dim progress As New List(Of String)
+                         Dim onProgress As Synchro.OnProgressEventHandler = Sub(phase, percentage, index, count) progress.Add(phase & ":" & percentage & ":" & index & "/" & count)
+                         AddHandler Synchro.OnProgress, onProgress
                          Assert.True(Synchro.DoSynchroCalendrier())
+                         RemoveHandler Synchro.OnProgress, onProgress
+                         ' One task in range: the task phase (0) reports it as 100 %.
+                         Assert.Equal({"0:100:1/1"}, progress.ToArray())
 
                          Dim items = TestHost.Folder("Calendrier/Eurêka.Planning").Items.Cast(Of Outlook.AppointmentItem)().ToList()
                          Assert.Equal({"5001"}, items.Select(Function(i) New OlTache(i).NumeroOrdre).ToArray())
