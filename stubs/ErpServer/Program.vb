@@ -121,6 +121,11 @@ Module Program
         Return _Data(name).AsArray()
     End Function
 
+    ''' <summary>Copies of the records of a list that match.</summary>
+    Private Function Matching(name As String, matches As Func(Of JsonNode, Boolean)) As JsonArray
+        Return New JsonArray(List(name).Where(matches).Select(Function(n) n.DeepClone()).ToArray())
+    End Function
+
     ''' <summary>The next number of a key: one more than the largest number already used.</summary>
     Private Function NextNumber(name As String, key As String) As String
         Dim numbers = List(name).Select(Function(n) Text(n, key)).Where(Function(s) s.All(AddressOf Char.IsDigit) AndAlso s <> "").Select(Function(s) Long.Parse(s))
@@ -182,7 +187,7 @@ Module Program
                 Case "GET /datetime"
                     Return Answer(New JsonObject From {{"date", DateTime.Now.ToString("yyyyMMdd")}, {"time", DateTime.Now.ToString("HHmmss")}})
                 Case "GET /clients"
-                    Return Answer(New JsonArray(List("clients").Where(Function(c) Text(c, "crep") = crep).Select(Function(c) c.DeepClone()).ToArray()))
+                    Return Answer(Matching("clients", Function(c) Text(c, "crep") = crep))
                 Case "POST /client", "PUT /client"
                     If Text(request, "ncli") = "" Then request("ncli") = NextNumber("clients", "ncli")
                     Dim ncli As String = Text(request, "ncli")
@@ -192,7 +197,7 @@ Module Program
                 Case "GET /actioncodes"
                     Return Answer(List("actioncodes").DeepClone())
                 Case "GET /actions"
-                    Return Answer(New JsonArray(List("actions").Where(Function(a) Text(a, "crep") = crep AndAlso InRange(Text(a, "dacd"), criteria, "datedebut", "datefin")).Select(Function(a) a.DeepClone()).ToArray()))
+                    Return Answer(Matching("actions", Function(a) Text(a, "crep") = crep AndAlso InRange(Text(a, "dacd"), criteria, "datedebut", "datefin")))
                 Case "POST /action", "PUT /action"
                     Dim saved As JsonObject = StoreAction(request, method)
                     Save()
@@ -207,7 +212,7 @@ Module Program
                 Case "GET /textes"
                     Dim naccs As New HashSet(Of String)(If(criteria("nacc") Is Nothing, New String() {}, criteria("nacc").AsArray().Select(Function(n) n.ToString())))
                     Dim type As String = Text(criteria, "type")
-                    Return Answer(New JsonArray(List("textes").Where(Function(t) naccs.Contains(Text(t, "nacc")) AndAlso Text(t, "type") = type).Select(Function(t) t.DeepClone()).ToArray()))
+                    Return Answer(Matching("textes", Function(t) naccs.Contains(Text(t, "nacc")) AndAlso Text(t, "type") = type))
                 Case "POST /texte", "PUT /texte"
                     Dim nacc As String = Text(request, "nacc")
                     Dim type As String = Text(request, "type")
@@ -216,7 +221,7 @@ Module Program
                     Return Answer(Nothing)
                 Case "GET /fichiers"
                     Dim nacc As String = Text(criteria, "nacc")
-                    Return Answer(New JsonArray(List("fichiers").Where(Function(f) Text(f, "nacc") = nacc).Select(Function(f) f.DeepClone()).ToArray()))
+                    Return Answer(Matching("fichiers", Function(f) Text(f, "nacc") = nacc))
                 Case "POST /fichier"
                     Convert.FromBase64String(Text(request, "data"))
                     request("chem") = "fichiers\" & Text(request, "nacc") & "\" & Text(request, "filename")
@@ -241,10 +246,10 @@ Module Program
                     Return New JsonObject From {{"success", "true"}, {"error", Nothing}, {"result", New JsonObject From {{"incd", incd}}}}
                 Case "GET /emails"
                     Dim mailid As String = Text(criteria, "mailid")
-                    Return Answer(New JsonArray(List("emails").Where(Function(m) Text(m, "mailid") = mailid).Select(Function(m) m.DeepClone()).ToArray()))
+                    Return Answer(Matching("emails", Function(m) Text(m, "mailid") = mailid))
                 Case "GET /calendrier"
-                    Return Answer(New JsonArray(List("taches").Where(Function(t) Text(t, "appl") = Text(criteria, "appl") AndAlso Text(t, "ndos") = Text(criteria, "ndos") AndAlso
-                        Text(t, "matricule") = Text(criteria, "user") AndAlso InRange(Text(t, "date_debut8"), criteria, "datedebut", "datefin")).Select(Function(t) t.DeepClone()).ToArray()))
+                    Return Answer(Matching("taches", Function(t) Text(t, "appl") = Text(criteria, "appl") AndAlso Text(t, "ndos") = Text(criteria, "ndos") AndAlso
+                        Text(t, "matricule") = Text(criteria, "user") AndAlso InRange(Text(t, "date_debut8"), criteria, "datedebut", "datefin")))
             End Select
 
             status = 404
