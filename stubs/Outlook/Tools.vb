@@ -299,8 +299,11 @@ Namespace Microsoft.Office.Tools.Outlook
 
     ''' <summary>Creates the runtime's objects for the add-in.</summary>
     Public Class Factory
+        ''' <summary>The task panes of the add-in, as the host shows them in its windows.</summary>
+        Public ReadOnly Property CustomTaskPanes As New Microsoft.Office.Tools.CustomTaskPaneCollection()
+
         Public Function CreateCustomTaskPaneCollection(host As Object, hostItem As Object, primaryCookie As String, identifier As String, containerComponent As Object) As Microsoft.Office.Tools.CustomTaskPaneCollection
-            Return New Microsoft.Office.Tools.CustomTaskPaneCollection()
+            Return CustomTaskPanes
         End Function
 
         Public Function CreateFormRegionManifest() As FormRegionManifest
