@@ -283,36 +283,50 @@ Namespace Microsoft.Office.Interop.Outlook
         End Function
     End Class
 
-    ''' <summary>The items of a folder, or those that Restrict kept. Indexes start at 1.</summary>
-    Public Class Items
+    ''' <summary>A collection of Outlook's kind: indexes start at 1, enumeration runs on a copy.</summary>
+    Public MustInherit Class OneBasedCollection
         Implements IEnumerable
 
-        Private ReadOnly _Folder As MAPIFolder
-        Private ReadOnly _List As List(Of OutlookItem)
+        Private ReadOnly _Values As IList
 
-        Friend Sub New(folder As MAPIFolder, list As List(Of OutlookItem))
-            _Folder = folder
-            _List = list
+        Protected Sub New(values As IList)
+            _Values = values
         End Sub
 
         Public ReadOnly Property Count As Integer
             Get
-                Return _List.Count
+                Return _Values.Count
             End Get
         End Property
 
         Default Public ReadOnly Property Item(index As Integer) As Object
             Get
-                Return _List(index - 1)
+                Return _Values(index - 1)
             End Get
         End Property
 
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return New ArrayList(_Values).GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>The items of a folder, or those that Restrict kept.</summary>
+    Public Class Items
+        Inherits OneBasedCollection
+
+        Private ReadOnly _Folder As MAPIFolder
+        Private ReadOnly _List As List(Of OutlookItem)
+
+        Friend Sub New(folder As MAPIFolder, list As List(Of OutlookItem))
+            MyBase.New(list)
+            _Folder = folder
+            _List = list
+        End Sub
+
         Public Sub Remove(index As Integer)
             Dim item = _List(index - 1)
-            _Folder.Content.Remove(item)
-            If _List IsNot _Folder.Content Then _List.Remove(item)
-            item.Parent = Nothing
-            Application.Current.SaveStore()
+            _List.Remove(item)
+            item.Delete()
         End Sub
 
         ''' <summary>
@@ -326,10 +340,6 @@ Namespace Microsoft.Office.Interop.Outlook
             Dim name = m.Groups(1).Value
             Dim value = If(m.Groups(2).Success, m.Groups(2).Value.Replace("''", "'"), m.Groups(3).Value.Replace("""""", """"))
             Return New Items(_Folder, _List.Where(Function(i) String.Equals(CStr(i.FieldValue(name)), value)).ToList())
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _List.ToList().GetEnumerator()
         End Function
     End Class
 
@@ -695,31 +705,13 @@ Namespace Microsoft.Office.Interop.Outlook
         End Sub
     End Class
 
-    ''' <summary>The items selected in an explorer. Indexes start at 1.</summary>
+    ''' <summary>The items selected in an explorer.</summary>
     Public Class Selection
-        Implements IEnumerable
-
-        Private ReadOnly _List As List(Of Object)
+        Inherits OneBasedCollection
 
         Public Sub New(items As IEnumerable)
-            _List = items.Cast(Of Object)().ToList()
+            MyBase.New(items.Cast(Of Object)().ToList())
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _List.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As Object
-            Get
-                Return _List(index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _List.GetEnumerator()
-        End Function
     End Class
 
     Public Class Explorer
