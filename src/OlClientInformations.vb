@@ -15,12 +15,20 @@ End Class
 ''' </summary>
 Public Class OlClientInformations
     Private _Contact As Outlook.ContactItem = Nothing
+    ''' <summary>
+    ''' The Eurêka appointments of the contact's client, read once for both interactions.
+    ''' </summary>
+    Private _Appointments As Outlook.AppointmentItem() = {}
 
     Public Sub New()
         Dim mail As Outlook.MailItem = ApplicationUtils.ConvertToMailItem(Globals.EurekaAddIn.Application.ActiveInspector.CurrentItem)
         Dim sender As String = New OlEmail(mail).GetSenderEmailAddress()
         If Not String.IsNullOrEmpty(sender) Then
             _Contact = OutlookUtils.GetContactItems().FirstOrDefault(Function(c) String.Equals(c.Email1Address, sender, StringComparison.OrdinalIgnoreCase))
+        End If
+        If _Contact IsNot Nothing Then
+            Dim numClient As String = New OlClient(_Contact).NumClient
+            _Appointments = OutlookUtils.GetAppointementItems().Where(Function(a) New OlAction(a).NumClient = numClient).ToArray()
         End If
     End Sub
 
@@ -36,21 +44,13 @@ Public Class OlClientInformations
     End Function
 
     Public Function GetLastInteraction() As OlClientInformation
-        Dim last As Outlook.AppointmentItem = GetClientAppointments().Where(Function(a) a.Start < DateTime.Now).OrderByDescending(Function(a) a.Start).FirstOrDefault()
+        Dim last As Outlook.AppointmentItem = _Appointments.Where(Function(a) a.Start < DateTime.Now).OrderByDescending(Function(a) a.Start).FirstOrDefault()
         Return ToInformation("Dernière interaction", last)
     End Function
 
     Public Function GetNextInteraction() As OlClientInformation
-        Dim [next] As Outlook.AppointmentItem = GetClientAppointments().Where(Function(a) a.Start >= DateTime.Now).OrderBy(Function(a) a.Start).FirstOrDefault()
+        Dim [next] As Outlook.AppointmentItem = _Appointments.Where(Function(a) a.Start >= DateTime.Now).OrderBy(Function(a) a.Start).FirstOrDefault()
         Return ToInformation("Prochaine interaction", [next])
-    End Function
-
-    Private Function GetClientAppointments() As IEnumerable(Of Outlook.AppointmentItem)
-        If _Contact Is Nothing Then
-            Return New Outlook.AppointmentItem() {}
-        End If
-        Dim numClient As String = New OlClient(_Contact).NumClient
-        Return OutlookUtils.GetAppointementItems().Where(Function(a) New OlAction(a).NumClient = numClient)
     End Function
 
     Private Shared Function ToInformation(title As String, appointment As Outlook.AppointmentItem) As OlClientInformation
