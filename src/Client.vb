@@ -29,9 +29,9 @@ Public Class Client
     ''' </summary>
     <DataMember(Name:="mten")>
     Public Property Encours As String
-    <DataMember(Name:="dma8")>
-    Public Property HeureModification As String
     <DataMember(Name:="hhm6")>
+    Public Property HeureModification As String
+    <DataMember(Name:="dma8")>
     Public Property DateModification As String
 
 End Class

@@ -45,9 +45,10 @@ Public Class SynchroTests
                          Assert.Contains(LogItemsManager.GetInstance().Logs, Function(l) l.Objet = "Rendez-vous incomplet")
                          Assert.DoesNotContain(ErpList("actions"), Function(a) CStr(a("obrl")) = "Rendez-vous incomplet")
 
-                         ' Changed in Outlook and not yet synchronised, it is updated: the note goes up as COF,
-                         ' the attachment already sent is not sent again.
+                         ' Changed in Outlook and not yet synchronised (as its Informations region marks it when
+                         ' saved), it is updated: the note goes up as COF, the attachment already sent is not sent again.
                          complete.Body = "Note modifiée"
+                         Dim edited As New OlAction(complete) With {.EstSynchronisee = False}
                          complete.Save()
                          Assert.True(Synchro.DoSynchroActions())
                          Assert.Equal("Note modifiée", Texte(nacc, "COF"))
@@ -78,7 +79,8 @@ Public Class SynchroTests
                          Dim server = ApplicationUtils.GetServeurUrl()
                          Dim changed = WebServicesErp.GetActions(server, Nothing, Nothing).Actions.Single(Function(a) a.NumAction = "1")
                          changed.ObjetRelance = "Relance commande urgente"
-                         changed.DateModification = Date.Today.AddDays(1).ToString("yyyyMMdd")
+                         ' The ERP stamps the change to the second: it is made a second after the synchronisation.
+                         Threading.Thread.Sleep(1000)
                          Assert.NotNull(WebServicesErp.UpdateAction(server, changed))
                          Assert.True(Synchro.DoSynchroActions())
                          Assert.Equal("Relance commande urgente", AppointmentOfAction("1").Subject)
@@ -104,6 +106,19 @@ Public Class SynchroTests
                          Assert.False(String.IsNullOrEmpty(CStr(added("ncli"))))
 
                          Assert.Equal({"VIS", "TEL", "RDV"}, CachedDataManager.GetInstance().ActionsCodes.Select(Function(c) c.Code).ToArray())
+
+                         ' A client changed in the ERP after the synchronisation, with the same amount, updates its
+                         ' contact; the ERP stamps the change to the second, so it is made a second later. The client
+                         ' created in the ERP is read back too.
+                         Dim server = ApplicationUtils.GetServeurUrl()
+                         Dim changed = WebServicesErp.GetClients(server).Clients.Single(Function(c) c.NumClient = "1002")
+                         changed.Ville = "Marseille"
+                         Threading.Thread.Sleep(1000)
+                         Assert.NotNull(WebServicesErp.UpdateClient(server, changed))
+                         Assert.True(Synchro.DoSynchroActions())
+                         contacts = TestHost.Folder("Contacts/Eurêka").Items.Cast(Of Outlook.ContactItem)().ToList()
+                         Assert.Equal("Marseille", contacts.Single(Function(c) c.FullName = "Martin SARL").BusinessAddressCity)
+                         Assert.Equal("0.00", TestHost.Prop(contacts.Single(Function(c) c.FullName = "Nouveau Client SARL"), "Eureka.Encours"))
                      End Sub)
     End Sub
 

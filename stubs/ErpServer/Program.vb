@@ -142,6 +142,13 @@ Module Program
         End If
     End Sub
 
+    ''' <summary>The ERP keeps a record's modification date and time itself, at each write.</summary>
+    Private Sub Stamp(record As JsonObject)
+        Dim now As DateTime = DateTime.Now
+        record("dma8") = now.ToString("yyyyMMdd")
+        record("hhm6") = now.ToString("HHmmss")
+    End Sub
+
     Private Sub Save()
         File.WriteAllText(_DataPath, _Data.ToJsonString(New System.Text.Json.JsonSerializerOptions With {.WriteIndented = True, .Encoder = System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping}))
     End Sub
@@ -190,6 +197,9 @@ Module Program
                     Return Answer(Matching("clients", Function(c) Text(c, "crep") = crep))
                 Case "POST /client", "PUT /client"
                     If Text(request, "ncli") = "" Then request("ncli") = NextNumber("clients", "ncli")
+                    ' A client the ERP creates owes nothing yet.
+                    If method = "POST" AndAlso Text(request, "mten") = "" Then request("mten") = "0.00"
+                    Stamp(request)
                     Dim ncli As String = Text(request, "ncli")
                     Replace("clients", request, Function(c) Text(c, "ncli") = ncli)
                     Save()
@@ -214,6 +224,7 @@ Module Program
                     Dim type As String = Text(criteria, "type")
                     Return Answer(Matching("textes", Function(t) naccs.Contains(Text(t, "nacc")) AndAlso Text(t, "type") = type))
                 Case "POST /texte", "PUT /texte"
+                    Stamp(request)
                     Dim nacc As String = Text(request, "nacc")
                     Dim type As String = Text(request, "type")
                     Replace("textes", request, Function(t) Text(t, "nacc") = nacc AndAlso Text(t, "type") = type)
@@ -260,6 +271,7 @@ Module Program
     ''' <summary>Adds the action under a new number, or replaces the one with its number.</summary>
     Private Function StoreAction(action As JsonObject, method As String) As JsonObject
         If method = "POST" OrElse Text(action, "nacc") = "" Then action("nacc") = NextNumber("actions", "nacc")
+        Stamp(action)
         Dim nacc As String = Text(action, "nacc")
         Replace("actions", action, Function(a) Text(a, "nacc") = nacc)
         Return action
