@@ -53,6 +53,9 @@ Public Class AppointmentTests
                          Dim window = NewAppointment("Visite client")
                          Dim item = DirectCast(window.Inspector.CurrentItem, Outlook.AppointmentItem)
                          Dim form = window.Regions.OfType(Of ContactErpForm)().Single()
+                         ' A newer appointment is open too; the user goes back to the first one.
+                         Dim other = NewAppointment("Autre visite")
+                         TestHost.Click(window)
                          Dim list = DirectCast(form.Controls.Find("lstView", True).Single(), ListView)
                          Dim search = DirectCast(form.Controls.Find("txtRechercher", True).Single(), TextBox)
                          Assert.True(list.Items.Count >= 2)
@@ -65,6 +68,8 @@ Public Class AppointmentTests
                          list.Items(0).Checked = True
                          Assert.Equal("1001", TestHost.Prop(item, "Eureka.NumClient"))
                          Assert.Equal("Dupont SA", TestHost.Prop(item, "Eureka.NomClient"))
+                         Assert.Equal("", TestHost.Prop(DirectCast(other.Inspector.CurrentItem, Outlook.AppointmentItem), "Eureka.NumClient"))
+                         other.Close()
 
                          list.Items(0).Checked = False
                          Assert.Equal("", TestHost.Prop(item, "Eureka.NumClient"))

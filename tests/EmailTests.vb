@@ -48,6 +48,9 @@ Public Class EmailTests
                          Dim mail = TestHost.FindItem(Of Outlook.MailItem)("Boîte de réception", "Commande ouverte")
                          mail.Display()
                          Dim window = TestHost.Host.InspectorWindows.Last()
+                         ' Another mail opened and closed meanwhile leaves this one the inspector in use.
+                         TestHost.FindItem(Of Outlook.MailItem)("Boîte de réception", "Question tarif").Display()
+                         TestHost.Host.InspectorWindows.Last().Close()
                          Assert.True(TestHost.Host.IsVisible("BtnSaveCurrentEmail", window.Inspector))
 
                          TestHost.Host.Click("BtnSaveCurrentEmail", window.Inspector)
@@ -67,9 +70,9 @@ Public Class EmailTests
                          Dim mail As Outlook.MailItem = TestHost.App.CreateItem(Outlook.OlItemType.olMailItem)
                          mail.Subject = "Proposition commerciale"
                          mail.Body = "Voici notre proposition."
-                         mail.Recipients.Add("marie@martin-sarl.fr")
                          mail.Display()
                          Dim window = TestHost.Host.InspectorWindows.Last()
+                         window.Page.Controls("txtÀ").Text = "marie@martin-sarl.fr; paul@dupont.fr"
                          Assert.True(TestHost.Host.IsVisible("BtnSendAndSaveCurrentEmail", window.Inspector))
 
                          TestHost.Host.Click("BtnSendAndSaveCurrentEmail", window.Inspector)
@@ -80,7 +83,7 @@ Public Class EmailTests
                          Assert.True(CBool(saved("issentemail")))
                          Assert.Equal("jean.commercial@exemple.fr", CStr(saved("mailfrom")))
                          Assert.Equal("Jean Commercial", CStr(saved("sendername")))
-                         Assert.Equal("marie@martin-sarl.fr", CStr(saved("recipients")(0)("address")))
+                         Assert.Equal({"marie@martin-sarl.fr", "paul@dupont.fr"}, saved("recipients").Select(Function(r) CStr(r("address"))).ToArray())
                      End Sub)
     End Sub
 

@@ -108,6 +108,14 @@ Public Module TestHost
         End While
     End Sub
 
+    ''' <summary>A left click in the form, through Mono's message queue, as the X server delivers it.</summary>
+    Public Sub Click(form As Form)
+        Dim xplat As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI")
+        Dim msg As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.Msg")
+        xplat.GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing).Invoke(Nothing, {form.Handle, [Enum].ToObject(msg, &H201), IntPtr.Zero, IntPtr.Zero})
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
     Public Function OpenForm(Of T As Form)() As T
         Return System.Windows.Forms.Application.OpenForms.OfType(Of T)().LastOrDefault()
     End Function

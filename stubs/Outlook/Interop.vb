@@ -72,6 +72,7 @@ Namespace Microsoft.Office.Interop.Outlook
         Friend ReadOnly Data As StoreData
         Private _ActiveExplorer As Explorer
         Private _ActiveInspector As Inspector
+        Private ReadOnly _OpenInspectors As New List(Of Inspector)
 
         ''' <summary>The one application of this process; items reach their store through it.</summary>
         Public Shared Property Current As Application
@@ -102,9 +103,14 @@ Namespace Microsoft.Office.Interop.Outlook
             Return _ActiveExplorer
         End Function
 
+        ''' <summary>The inspector the user works in: the one activated last of those still open.</summary>
         Public Function ActiveInspector() As Inspector
             Return _ActiveInspector
         End Function
+
+        Friend Sub Activate(inspector As Inspector)
+            If _OpenInspectors.Contains(inspector) Then _ActiveInspector = inspector
+        End Sub
 
         Public Function CreateItem(type As OlItemType) As Object
             Select Case type
@@ -119,10 +125,12 @@ Namespace Microsoft.Office.Interop.Outlook
 
         ''' <summary>Opens an inspector on the item, as Outlook does for Display or a double-click.</summary>
         Public Function Display(item As OutlookItem) As Inspector
-            Dim inspector As New Inspector(item)
+            Dim inspector As New Inspector(item, Me)
+            _OpenInspectors.Add(inspector)
             _ActiveInspector = inspector
             AddHandler inspector.Close, Sub()
-                                            If _ActiveInspector Is inspector Then _ActiveInspector = Nothing
+                                            _OpenInspectors.Remove(inspector)
+                                            If _ActiveInspector Is inspector Then _ActiveInspector = _OpenInspectors.LastOrDefault()
                                         End Sub
             Inspectors.RaiseNewInspector(inspector)
             If InspectorOpened IsNot Nothing Then InspectorOpened.Invoke(inspector)
@@ -745,12 +753,19 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class Inspector
+        Private ReadOnly _Application As Application
         Public ReadOnly Property CurrentItem As Object
 
         Public Event Close()
 
-        Friend Sub New(item As Object)
+        Friend Sub New(item As Object, application As Application)
             CurrentItem = item
+            _Application = application
+        End Sub
+
+        ''' <summary>Its window comes to the front: it is the application's ActiveInspector.</summary>
+        Public Sub Activate()
+            _Application.Activate(Me)
         End Sub
 
         ''' <summary>The window of the inspector closes.</summary>
