@@ -91,4 +91,29 @@ Public Class RibbonTests
                      End Sub)
     End Sub
 
+    <Fact>
+    Public Sub Ribbon_ALoginOnTheBackgroundWorkerShowsTheFeatureButtons_RefreshedOnTheUIThread()
+        TestHost.Run(Sub()
+                         Dim explorer As New OutlookHost.ExplorerWindow(TestHost.Host)
+                         explorer.Show()
+                         Try
+                             TestHost.UseSettings("crm", "crm")
+                             Assert.True(Synchro.LoginIfNotLogged(True))
+                             Dim button = explorer.Controls.Find("BtnSynchronizationMail", True).Single()
+                             Assert.False(button.Visible)
+
+                             TestHost.UseSettings("demo", "demo")
+                             Dim refreshedOn As Threading.Thread = Nothing
+                             AddHandler button.VisibleChanged, Sub() refreshedOn = Threading.Thread.CurrentThread
+                             Dim login = Threading.Tasks.Task.Run(Function() Synchro.LoginIfNotLogged(True))
+                             TestHost.WaitUntil(Function() login.IsCompleted AndAlso button.Visible)
+                             Assert.True(login.Result)
+                             Assert.Same(Threading.Thread.CurrentThread, refreshedOn)
+                         Finally
+                             explorer.Close()
+                             TestHost.UseSettings("demo", "demo")
+                         End Try
+                     End Sub)
+    End Sub
+
 End Class
