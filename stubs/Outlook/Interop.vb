@@ -71,7 +71,7 @@ Namespace Microsoft.Office.Interop.Outlook
         Private ReadOnly _Lock As New Object
         Friend ReadOnly Data As StoreData
         Private _ActiveExplorer As Explorer
-        Private _ActiveInspector As Inspector
+        ''' <summary>The open inspectors, the one activated last at the end.</summary>
         Private ReadOnly _OpenInspectors As New List(Of Inspector)
 
         ''' <summary>The one application of this process; items reach their store through it.</summary>
@@ -105,11 +105,11 @@ Namespace Microsoft.Office.Interop.Outlook
 
         ''' <summary>The inspector the user works in: the one activated last of those still open.</summary>
         Public Function ActiveInspector() As Inspector
-            Return _ActiveInspector
+            Return _OpenInspectors.LastOrDefault()
         End Function
 
         Friend Sub Activate(inspector As Inspector)
-            If _OpenInspectors.Contains(inspector) Then _ActiveInspector = inspector
+            If _OpenInspectors.Remove(inspector) Then _OpenInspectors.Add(inspector)
         End Sub
 
         Public Function CreateItem(type As OlItemType) As Object
@@ -127,11 +127,7 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Function Display(item As OutlookItem) As Inspector
             Dim inspector As New Inspector(item, Me)
             _OpenInspectors.Add(inspector)
-            _ActiveInspector = inspector
-            AddHandler inspector.Close, Sub()
-                                            _OpenInspectors.Remove(inspector)
-                                            If _ActiveInspector Is inspector Then _ActiveInspector = _OpenInspectors.LastOrDefault()
-                                        End Sub
+            AddHandler inspector.Close, Sub() _OpenInspectors.Remove(inspector)
             Inspectors.RaiseNewInspector(inspector)
             If InspectorOpened IsNot Nothing Then InspectorOpened.Invoke(inspector)
             Return inspector
