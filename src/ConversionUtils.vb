@@ -23,11 +23,11 @@ Public Class ConversionUtils
         Dim minutes = 0
         Dim seconds = 0
 
-        ' Five- or six-digit times are HHmmss, and a five-digit time has lost its leading zero:
-        ' "93000" becomes "093000", which is 09:30:00.
-        If time.Length >= 5 Then
-            If time.Length = 5 Then
-                time = "0" & time
+        ' Three- to six-digit times are HHmmss that may have lost their leading zeros: "93000"
+        ' becomes "093000", which is 09:30:00, and "930" becomes "000930", which is 00:09:30.
+        If time.Length >= 3 Then
+            If time.Length < 6 Then
+                time = time.PadLeft(6, "0"c)
             End If
             hours = Integer.Parse(time.Substring(0, 2))
             minutes = Integer.Parse(time.Substring(2, 2))

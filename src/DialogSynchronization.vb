@@ -52,6 +52,7 @@ Public Class DialogSynchronization
     lblProgressionDetails.ForeColor = Color.Black
     lblProgressionDetails.Text = "Début de la Synchronisation"
     btnCancel.Enabled = True
+    btnClose.Enabled = False
   End Sub
 
   Private _Nb As Integer = 0
@@ -117,14 +118,21 @@ Public Class DialogSynchronization
   End Function
 
   Private Sub BackgroundWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
-    If SettingsManager.GetInstance().ActionsSynchronize Then
-      ' _Success holds the result of the last sync that ran here.
-      _Success = Synchro.DoSynchroActions()
-    End If
+    ' _Success holds True only when every sync that ran here succeeded and none threw; a cancel
+    ' skips the calendar sync and ends the run as a failure.
+    Try
+      If SettingsManager.GetInstance().ActionsSynchronize Then
+        _Success = Synchro.DoSynchroActions()
+      End If
 
-    If SettingsManager.GetInstance().TachesSynchronize AndAlso SettingsManager.GetInstance().PlanningInterneVisible Then
-      _Success = Synchro.DoSynchroCalendrier()
-    End If
+      If SettingsManager.GetInstance().TachesSynchronize AndAlso SettingsManager.GetInstance().PlanningInterneVisible AndAlso Not _BackgroundWorker.CancellationPending Then
+        _Success = Synchro.DoSynchroCalendrier() AndAlso (_Success OrElse Not SettingsManager.GetInstance().ActionsSynchronize)
+      End If
+      _Success = _Success AndAlso Not _BackgroundWorker.CancellationPending
+    Catch ex As Exception
+      _Success = False
+      LogManager.GetInstance().Log(LogDataType.Error, False, Date.Now, ex.Message, ex.StackTrace)
+    End Try
 
     _BackgroundWorker.ReportProgress(100)
     _Nb = 0
@@ -158,13 +166,13 @@ Public Class DialogSynchronization
   End Sub
 
   Private Sub DialogSynchronization_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    ' Closing is refused while btnClose is disabled, and the sync's handlers then stay.
+    e.Cancel = Not btnClose.Enabled
+    If e.Cancel Then Return
     RemoveHandler _BackgroundWorker.DoWork, AddressOf BackgroundWorker_DoWork
     RemoveHandler _BackgroundWorker.ProgressChanged, AddressOf BackgroundWorker_ProgressChanged
 
     RemoveHandler Synchro.OnProgress, AddressOf OnProgress
-
-    ' Closing is refused while btnClose is disabled.
-    e.Cancel = Not btnClose.Enabled
   End Sub
 #End Region
 End Class

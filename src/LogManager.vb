@@ -96,7 +96,7 @@ Public Class LogManager
 
     Private Sub Save()
         If _Data IsNot Nothing AndAlso _Data.Details IsNot Nothing AndAlso _Data.Details.Length > _MaxLogEntries Then
-            _Data.Details = _Data.Details.OrderByDescending(Function(b) Date.Parse(b.Date).Ticks).Take(_MaxLogEntries).ToArray
+            _Data.Details = _Data.Details.OrderBy(Function(b) Date.Parse(b.Date).Ticks).Skip(_Data.Details.Length - _MaxLogEntries).ToArray
         End If
         FileTools.Save(Of LogData)(_LogFilename, _Data)
     End Sub

@@ -130,7 +130,7 @@ Public Class OutlookUtils
         ' Only items whose categories start with the add-in category are compared. With several
         ' matches, the last one in the array is returned.
         For Each _appointment As AppointmentItem In items
-            If _appointment.Categories.StartsWith(OlCategory.AppointmentCategory) Then
+            If _appointment.Categories IsNot Nothing AndAlso _appointment.Categories.StartsWith(OlCategory.AppointmentCategory) Then
                 If _appointment.ConversationID = id Then
                     appointment = _appointment
                 End If

@@ -42,7 +42,7 @@ Public Class Ribbon
     End Sub
 
     Public Function GetCalendrierInterneVisible() As Boolean
-        Return _CRMVisible
+        Return _PlanningInterneVisible
     End Function
 
     ''' <summary>

@@ -68,6 +68,8 @@ Public Class SettingsManager
         userSettingsData.TachesSynchronize = synchronizeTaches
         userSettingsData.TachesSynchronizationRange = synchronizationRangeTaches
         userSettingsData.EmailsOpenAfterSaveInEureka = openAfterSaveInEureka
+        userSettingsData.EmailsMoveAfterSaveInEureka = Me.EmailsMoveAfterSaveInEureka
+        userSettingsData.EmailsMoveAfterSaveInEurekaFolder = Me.EmailsMoveAfterSaveInEurekaFolder
 
         userSettingsData.Flags = 0
         If CRMVisible Then userSettingsData.Flags = userSettingsData.Flags Or SettingsFlags.CRM

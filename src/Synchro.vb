@@ -132,7 +132,7 @@ Public Class Synchro
 
                             ' SingleOrDefault returns Nothing when the action has no report and
                             ' throws when two texts share its number; that exception lands in the
-                            ' Catch below and the action is skipped for this run.
+                            ' Catch below and the action is skipped for this run and logged.
                             wOlAction.UpdateCompteRendu(wCompteRendu)
 
 
@@ -150,6 +150,8 @@ Public Class Synchro
                             wOlAction.Update(pAction)
 
                         Catch ex As Exception
+                            ' The skipped action is listed with the synchronisation's errors.
+                            LogItemsManager.GetInstance().Log(pAction.ObjetRelance, ConversionUtils.SecureConvertDateTime(pAction.DateDebut, pAction.HeureDebut).ToString(), pAction.CodeAction, pAction.NumClient, String.Empty)
                         End Try
                     End If
                 End If
@@ -458,13 +460,12 @@ Public Class Synchro
 
         Dim wAttachments As Microsoft.Office.Interop.Outlook.Attachments = CallGetAppointementItemAttachments(wOutlookAppointment)
 
-        ' An attachment is uploaded unless its FileName occurs as a substring of a stored path:
-        ' "report.pdf" is skipped when "…\report.pdf" is stored, and also when only
-        ' "…\old_report.pdf" is.
+        ' An attachment is uploaded unless a stored path ends with its FileName: "report.pdf" is
+        ' skipped when "…\report.pdf" is stored, but not when only "…\old_report.pdf" is.
         For Each item In wAttachments
 
             ' Si le fichier n'a pas encore été synchronisé alors on le synchronise
-            If (Not wOlActionFichiers.Any(Function(x As String) x.Contains(item.FileName))) Then
+            If (Not wOlActionFichiers.Any(Function(x As String) x.EndsWith("\" & item.FileName))) Then
 
                 Dim wOlActionFichiersData As String = Convert.ToBase64String(CallOlActionGetAttachement(item, wAction))
 
@@ -484,8 +485,7 @@ Public Class Synchro
 
 
     ''' <summary>
-    ''' Returns False only when the action fetch fails; a missing reports or notes response is
-    ''' passed on as it is.
+    ''' Returns False when the actions, reports or notes fetch returns Nothing.
     ''' </summary>
     Private Shared Function SynchroActionsFromERP(ByVal serverName As String, ByVal pDateDebut As DateTime, pDateFin As DateTime) As Boolean
 
@@ -502,6 +502,9 @@ Public Class Synchro
 
         ' Récupérons les textes des actions
         Dim wActionTexte As ResponseGetTextes = WebServicesErp.GetTextes(serverName, New TexteData() With {.Nacc = wNumActions, .Type = "COF"})
+        If (wComptesRendus Is Nothing OrElse wActionTexte Is Nothing) Then
+            Return False
+        End If
 
         If (wResponseGetActions IsNot Nothing AndAlso wResponseGetActions.Actions IsNot Nothing) Then
 
@@ -889,7 +892,8 @@ Public Class Synchro
 
     ''' <summary>
     ''' The actions range starts at the server's date, not the local one, and runs forward only: 15
-    ''' days or 90 days. If no server date can be read, one forced login and one retry follow. A
+    ''' days or 90 days. If no server date can be read, one forced login and one retry follow, and
+    ''' the run fails when the retry reads none either. A
     ''' range setting other than the two known values leaves both dates at their default, and the
     ''' Outlook side is then not filtered by date.
     ''' </summary>
@@ -905,6 +909,7 @@ Public Class Synchro
         If (Not wResult) Then
             wResult = Synchro.LoginIfNotLogged(True)
             wDateModificationERP = GetDateServerTime()
+            wResult = wResult AndAlso wDateModificationERP.HasValue
         End If
 
         Dim wDateDebut As DateTime = Nothing

@@ -50,9 +50,10 @@ Public Class ThreadUtils
             _CounterNbRetry = 0
             If Not _BackgroundWorker.IsBusy Then
                 ' RunWorkerAsync is posted to the add-in's synchronization context, so the worker
-                ' is started from that context's thread.
+                ' is started from that context's thread, unless a start posted before it has
+                ' already started the worker.
                 Globals.EurekaAddIn.SynchronizationContext.Post(Sub()
-                                                                    _BackgroundWorker.RunWorkerAsync()
+                                                                    If Not _BackgroundWorker.IsBusy Then _BackgroundWorker.RunWorkerAsync()
                                                                 End Sub, Nothing)
             End If
         End If
@@ -74,7 +75,14 @@ Public Class ThreadUtils
             ' A pass syncs only when Outlook's Exchange mode is above offline and the setting
             ' allows it. Otherwise it skips straight to the sleep.
             If Globals.EurekaAddIn.Application.GetNamespace("MAPI").ExchangeConnectionMode > Outlook.OlExchangeConnectionMode.olOffline And SettingsManager.GetInstance().ActionsSynchronize Then
-                If Not Synchro.DoSynchroActions() Then
+                Dim bSynchronized As Boolean = False
+                ' A pass that throws is logged and counts as a failed pass.
+                Try
+                    bSynchronized = Synchro.DoSynchroActions()
+                Catch ex As Exception
+                    LogManager.GetInstance().Log(LogDataType.Error, False, Date.Now, ex.Message, ex.StackTrace)
+                End Try
+                If Not bSynchronized Then
                     _CounterNbRetry = _CounterNbRetry + 1
                     ' Failures count up from the last Run or Stop. On the tenth the loop ends, and
                     ' Run must be called again.

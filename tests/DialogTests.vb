@@ -22,6 +22,54 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub SynchronisationDialog_CannotBeClosedWhileRunning_CancelSkipsThePlanning_AndAnErrorEndsItAsAFailure()
+        TestHost.Run(Sub()
+                         Dim ui = Threading.SynchronizationContext.Current
+                         Dim closedWhileRunning As Boolean = True
+                         Dim cancelled As Boolean = False
+                         Dim cancelOnce As Synchro.OnProgressEventHandler = Sub(phase, percentage, index, count)
+                                                                                If cancelled Then Return
+                                                                                cancelled = True
+                                                                                ui.Send(Sub(state)
+                                                                                            Dim running = TestHost.OpenForm(Of DialogSynchronization)()
+                                                                                            running.Close()
+                                                                                            closedWhileRunning = TestHost.OpenForm(Of DialogSynchronization)() Is Nothing
+                                                                                            running.btnCancel.PerformClick()
+                                                                                        End Sub, Nothing)
+                                                                            End Sub
+                         Dim thrown As Boolean = False
+                         Dim throwOnce As Synchro.OnProgressEventHandler = Sub(phase, percentage, index, count)
+                                                                               If Not thrown Then thrown = True : Throw New InvalidOperationException("Panne pendant la synchronisation")
+                                                                           End Sub
+                         OutlookUtils.ClearTachesAppointementItems()
+                         Try
+                             AddHandler Synchro.OnProgress, cancelOnce
+                             TestHost.Host.Click("BtnSynchronization")
+                             Dim dialog = TestHost.OpenForm(Of DialogSynchronization)()
+                             TestHost.WaitUntil(Function() dialog.btnClose.Enabled)
+                             Assert.True(cancelled)
+                             Assert.False(closedWhileRunning)
+                             Assert.Equal(Messages.txtMsgSynchFailed, dialog.lblProgressionDetails.Text)
+                             Assert.DoesNotContain(TestHost.Folder("Calendrier/Eurêka.Planning").Items.Cast(Of Outlook.AppointmentItem)(), Function(i) i.Subject = "Câblage du bâtiment B")
+                             dialog.btnClose.PerformClick()
+                             RemoveHandler Synchro.OnProgress, cancelOnce
+
+                             AddHandler Synchro.OnProgress, throwOnce
+                             TestHost.Host.Click("BtnSynchronization")
+                             dialog = TestHost.OpenForm(Of DialogSynchronization)()
+                             TestHost.WaitUntil(Function() dialog.btnClose.Enabled)
+                             Assert.Equal(Messages.txtMsgSynchFailed, dialog.lblProgressionDetails.Text)
+                             Assert.Equal("Panne pendant la synchronisation", LogManager.GetInstance().GetLastErrorMessage())
+                             dialog.btnClose.PerformClick()
+                             Assert.Null(TestHost.OpenForm(Of DialogSynchronization)())
+                         Finally
+                             RemoveHandler Synchro.OnProgress, cancelOnce
+                             RemoveHandler Synchro.OnProgress, throwOnce
+                         End Try
+                     End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ParametersDialog_LoadsTestsAndSavesTheSettings_AndStartsAndStopsTheWorker()
         TestHost.Run(Sub()
                          Dim settings = SettingsManager.GetInstance()
@@ -77,6 +125,8 @@ Public Class DialogTests
                              Assert.Equal(SynchronizationRange.synch15Days, saved.SynchronizationRange)
                              Assert.Equal(300, saved.UpdateInterval)
                              Assert.Equal(SettingsFlags.CRM Or SettingsFlags.PlanningInterne Or SettingsFlags.ActionsCommerciales, saved.Flags)
+                             Assert.True(saved.EmailsMoveAfterSaveInEureka)
+                             Assert.Equal("Sauvegardés dans Eurêka", saved.EmailsMoveAfterSaveInEurekaFolder)
 
                              TestHost.Host.Click("BtnParameter")
                              dialog = TestHost.OpenForm(Of DialogParameter)()
@@ -123,6 +173,14 @@ Public Class DialogTests
                          Assert.Equal({"second", "premier"}, listed)
                          Assert.Equal(0, afterErase)
                          Assert.Empty(log.Logs)
+
+                         ' Past 100 entries the oldest go, and the last entry is still the latest.
+                         For i = 1 To 100
+                             log.Log(LogDataType.Error, False, Nothing, "ancien")
+                         Next
+                         log.Log(LogDataType.Error, False, Nothing, "dernier")
+                         Assert.Equal(100, log.Logs.Length)
+                         Assert.Equal("dernier", log.GetLastLogMessage().Message)
                      End Sub)
     End Sub
 

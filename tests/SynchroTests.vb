@@ -163,11 +163,19 @@ Public Class SynchroTests
                          Dim settings = SettingsManager.GetInstance()
                          Dim worker = DirectCast(GetType(ThreadUtils).GetField("_BackgroundWorker", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(ThreadUtils.Instance), ComponentModel.BackgroundWorker)
                          Dim synchs = Function() LogManager.GetInstance().Logs.Count(Function(l) l.Type = LogDataType.Synch AndAlso l.Success)
+                         ' The first pass throws: it is logged and the worker goes on to the next one.
+                         Dim thrown As Boolean = False
+                         Dim throwOnce As Synchro.OnProgressEventHandler = Sub(phase, percentage, index, count)
+                                                                               If Not thrown Then thrown = True : Throw New InvalidOperationException("Panne du passage")
+                                                                           End Sub
                          settings.UpdateInterval = 0
                          Try
                              Dim before = synchs()
+                             AddHandler Synchro.OnProgress, throwOnce
                              ThreadUtils.Instance.Run()
                              TestHost.WaitUntil(Function() synchs() > before)
+                             Assert.True(thrown)
+                             Assert.Equal("Panne du passage", LogManager.GetInstance().GetLastErrorMessage())
                              ThreadUtils.Instance.Stop()
                              TestHost.WaitUntil(Function() Not worker.IsBusy)
 
@@ -179,6 +187,7 @@ Public Class SynchroTests
                              Dim failures = CInt(GetType(ThreadUtils).GetField("_CounterNbRetry", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(ThreadUtils.Instance))
                              Assert.Equal(10, failures)
                          Finally
+                             RemoveHandler Synchro.OnProgress, throwOnce
                              ThreadUtils.Instance.Stop()
                              settings.Port = TestHost.ErpPort
                              settings.UpdateInterval = 60
