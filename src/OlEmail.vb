@@ -1,4 +1,3 @@
-Imports OutlookAddIn.Outils
 Imports Microsoft.Office.Interop
 Imports System.Text.RegularExpressions
 Public Class OlEmailRecipient

@@ -1,4 +1,3 @@
-Imports OutlookAddIn.Outils
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Outlook
 

@@ -1,8 +1,4 @@
 Imports System.Net
-Imports PriraVo
-Imports PriraVo.Utils
-Imports PriraVo.Objets
-Imports PriraVo.Objets.Erp
 Imports System.Security.Cryptography.X509Certificates
 
 ''' <summary>
