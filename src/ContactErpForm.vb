@@ -243,7 +243,7 @@ Partial Public Class ContactErpForm
             End Get
         End Property
 
-        Private Sub ContactErpFromFactory_FormRegionInitializing(sender As Object, e As Microsoft.Office.Tools.Outlook.FormRegionInitializingEventArgs) Handles Me.FormRegionInitializing
+        Private Sub ContactErpFormFactory_FormRegionInitializing(sender As Object, e As Microsoft.Office.Tools.Outlook.FormRegionInitializingEventArgs) Handles Me.FormRegionInitializing
             ' The region is shown only when IsEurekaAction accepts the item. TryCast passes
             ' Nothing for anything that is not an appointment.
             If (Not OlAction.IsEurekaAction(TryCast(e.OutlookItem, Outlook.AppointmentItem))) Then

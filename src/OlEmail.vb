@@ -277,14 +277,14 @@ Public Class OlEmail
         Dim bArray As Byte() = New Byte() {}
 
         ' Fixed file name in the temp folder, overwritten on each call and deleted once read.
-        Dim tempFolder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "mail.msg")
+        Dim tempFile = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "mail.msg")
 
-        _EmailItem.SaveAs(tempFolder, Microsoft.Office.Interop.Outlook.OlSaveAsType.olMSG)
-        bArray = IO.File.ReadAllBytes(tempFolder)
+        _EmailItem.SaveAs(tempFile, Microsoft.Office.Interop.Outlook.OlSaveAsType.olMSG)
+        bArray = IO.File.ReadAllBytes(tempFile)
 
         mailData.Data = Convert.ToBase64String(bArray)
 
-        IO.File.Delete(tempFolder)
+        IO.File.Delete(tempFile)
 
         Return mailData
     End Function

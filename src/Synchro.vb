@@ -665,17 +665,17 @@ Public Class Synchro
 
                         ' Mise à jour ou création du texte de l'action (compte-rendu dans Outlook)
 
-                        Dim wCompteRenduAuraitChangeDansERP As Boolean = Not IsNothing(wComptesRendus.Textes.SingleOrDefault(Function(a As Texte) a.NumeroAction = wAction2.NumAction))
+                        Dim wCompteRenduExisteDansERP As Boolean = Not IsNothing(wComptesRendus.Textes.SingleOrDefault(Function(a As Texte) a.NumeroAction = wAction2.NumAction))
                         Dim wCompteRendu As Texte = CallOlCompteRenduToCompteRendu(outlookAppointment, wNumAction)
                         If (Not wCompteRendu Is Nothing) Then
-                            If wCompteRenduAuraitChangeDansERP Then
+                            If wCompteRenduExisteDansERP Then
                                 WebServicesErp.UpdateCompteRendu(serverName, wCompteRendu)
                             Else
                                 WebServicesErp.AddCompteRendu(serverName, wCompteRendu)
                             End If
                         End If
 
-                        Dim wNoteAuraitChangeDansERP As Boolean = Not IsNothing(wNotes.Textes.SingleOrDefault(Function(a As Texte) a.NumeroAction = wAction2.NumAction))
+                        Dim wNoteExisteDansERP As Boolean = Not IsNothing(wNotes.Textes.SingleOrDefault(Function(a As Texte) a.NumeroAction = wAction2.NumAction))
                         ' A blank note is never sent, so clearing the note in Outlook leaves the
                         ' ERP note as it was. Notes go through the report calls with type COF.
                         If (wAction2.Text IsNot Nothing AndAlso Not String.IsNullOrEmpty(wAction2.Text.Trim)) Then
@@ -683,7 +683,7 @@ Public Class Synchro
                             wNote.NumeroAction = wAction2.NumAction
                             wNote.Type = "COF" ' NOTE
                             wNote.Texte = wAction2.Text
-                            If wNoteAuraitChangeDansERP Then
+                            If wNoteExisteDansERP Then
                                 WebServicesErp.UpdateCompteRendu(serverName, wNote)
                             Else
                                 WebServicesErp.AddCompteRendu(serverName, wNote)
@@ -903,30 +903,30 @@ Public Class Synchro
 
         ' Gestion de la plage de synchro en fria (15 jours ou 3 mois)
 
-        Dim wDateModificationERP As DateTime? = GetDateServerTime()
-        Dim wResult As Boolean = wDateModificationERP.HasValue
+        Dim wDateServeur As DateTime? = GetDateServerTime()
+        Dim wResult As Boolean = wDateServeur.HasValue
 
         If (Not wResult) Then
             wResult = Synchro.LoginIfNotLogged(True)
-            wDateModificationERP = GetDateServerTime()
-            wResult = wResult AndAlso wDateModificationERP.HasValue
+            wDateServeur = GetDateServerTime()
+            wResult = wResult AndAlso wDateServeur.HasValue
         End If
 
         Dim wDateDebut As DateTime = Nothing
         Dim wDateFin As DateTime = Nothing
 
-        If wDateModificationERP IsNot Nothing Then
+        If wDateServeur IsNot Nothing Then
 
             Dim wSynchronizationRange As SynchronizationRange = SettingsManager.GetInstance().SynchronizationRange
 
             If wSynchronizationRange = SynchronizationRange.synch15Days Then
 
-                wDateDebut = wDateModificationERP.Value.Date
+                wDateDebut = wDateServeur.Value.Date
                 wDateFin = wDateDebut.AddDays(15)
 
             ElseIf wSynchronizationRange = SynchronizationRange.synch3Months Then
 
-                wDateDebut = wDateModificationERP.Value.Date
+                wDateDebut = wDateServeur.Value.Date
                 wDateFin = wDateDebut.AddDays(90)
 
             End If
@@ -945,7 +945,7 @@ Public Class Synchro
         If (wResult) Then
             wResult = SynchroActionCode()
             ' Mise à jour du log de synchronisation
-            LogManager.GetInstance().Log(LogDataType.Synch, wResult, wDateModificationERP.Value, "", "")
+            LogManager.GetInstance().Log(LogDataType.Synch, wResult, wDateServeur.Value, "", "")
         End If
 
         Return wResult

@@ -14,11 +14,7 @@ Public Class UserProperties
    Public Const cStrEurekaENTP As String = "Eureka.ENTP"
    Public Const cStrEurekaNACC As String = "Eureka.NACC"
    Public Const cStrEurekaGUID As String = "Eureka.GUID"
-   ''' <summary>
-   ''' The constant name and its stored value are spelled differently, and the value is the one on
-   ''' the items.
-   ''' </summary>
-   Public Const cStrEurekaEucours As String = "Eureka.Encours"
+   Public Const cStrEurekaEncours As String = "Eureka.Encours"
    Public Const cStrEurekaRdvDateModification As String = "Eureka.RdvDateModification"
    Public Const cStrEurekaRdvSynchronise As String = "Eureka.RdvSynchronise"
 

@@ -51,11 +51,7 @@ Friend NotInheritable Class WindowFormRegionCollection
         End Get
     End Property
 
-    ''' <summary>
-    ''' Despite its name, this returns the first ActionForm, in the same way as the lookups
-    ''' above.
-    ''' </summary>
-    Friend ReadOnly Property Test() As ActionForm
+    Friend ReadOnly Property ActionForm() As ActionForm
         Get
             For Each FormRegion As Object In Me
                 If TypeOf FormRegion Is ActionForm Then
