@@ -96,7 +96,7 @@ Partial Public Class ContactErpForm
         For Each Item In GetContacts()
 
             Dim item2 As ListViewItem = CreateItem(Item)
-            Dim ol As New OutlookAddIn.OlClient(Item)
+            Dim ol As New OlClient(Item)
             ' Checked is set before the row is added to the list, so this pre-check raises no
             ' ItemCheck and leaves the appointment unchanged.
             If numClient = ol.NumClient Then

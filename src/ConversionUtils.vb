@@ -37,8 +37,8 @@ Public Class ConversionUtils
                 time = "0" & time
             End If
             hours = Integer.Parse(time.Substring(0, 2))
-            minutes = "00"
-            seconds = "00"
+            minutes = 0
+            seconds = 0
         End If
 
         Dim dateTime = New DateTime(year, month, day, hours, minutes, seconds)

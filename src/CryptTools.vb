@@ -28,7 +28,6 @@ Public Class CryptTools
     End Function
 
     Public Shared Function CryptAESToByte(value As String) As Byte()
-        Dim b As Byte() = System.Text.Encoding.ASCII.GetBytes(value)
         Dim encryptedBytes As Byte() = Nothing
 
         Dim mKey As Byte() = System.Text.Encoding.ASCII.GetBytes(_AESKey)

@@ -263,8 +263,6 @@ Public Class DialogParameter
             Dim bRunning As Boolean = ThreadUtils.Instance.IsRunning()
             UpdateState(bRunning)
 
-            SettingsManager.GetInstance()
-
         End If
     End Sub
 

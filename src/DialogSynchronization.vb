@@ -1,4 +1,3 @@
-Imports System.Threading
 Imports Outlook = Microsoft.Office.Interop.Outlook
 
 Public Class DialogSynchronization
@@ -19,14 +18,11 @@ Public Class DialogSynchronization
 #End Region
 
 #Region "Private methods"
-  Private _SyncContext As SynchronizationContext
-
   Private Sub DialogSynchronization_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     ThreadUtils.Instance.Stop()
 
     ' Utilisation d'un thread pour l'activité en cours (synchronisation) car elle est longue et evite de bloquer Outlook.
     _BackgroundWorker = New System.ComponentModel.BackgroundWorker
-    _SyncContext = SynchronizationContext.Current
 
     _BackgroundWorker.WorkerReportsProgress = True
     _BackgroundWorker.WorkerSupportsCancellation = True
@@ -104,7 +100,7 @@ Public Class DialogSynchronization
   ''' Returns an empty string when the state carries no SynchronizationState, as with the 0%
   ''' reports.
   ''' </summary>
-  Private Function GetSynchronizationStateMessage(pObject As Object) As Object
+  Private Function GetSynchronizationStateMessage(pObject As Object) As String
     Dim strState As String = String.Empty
 
     If TypeOf pObject Is SynchronizationState Then

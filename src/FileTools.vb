@@ -12,8 +12,7 @@ Public Class FileTools
     Private Shared ReadOnly Property UserDirectory As String
         Get
             Dim appDataDir As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-            Dim applicationDirectoryname As String = _StrApplicationName
-            Return System.IO.Path.Combine(appDataDir, _StrEurekaSolutionFolderName, applicationDirectoryname)
+            Return System.IO.Path.Combine(appDataDir, _StrEurekaSolutionFolderName, _StrApplicationName)
         End Get
     End Property
 
@@ -64,7 +63,6 @@ Public Class FileTools
         Dim fn As String = System.IO.Path.Combine(UserDirectory, filename)
         Dim fileexists As Boolean = My.Computer.FileSystem.FileExists(fn)
         Dim data As T = Nothing
-        Dim s As String = String.Empty
         If fileexists Then
             Try
                 ' read from file

@@ -6,13 +6,11 @@ Public Class JSON
 
     Public Shared Function Deserialize(Of T As New)(ByVal data As String) As T
 
-        ' The new instance only supplies the type for the serializer; ReadObject replaces it.
-        Dim instance As T = Activator.CreateInstance(Of T)()
         Dim ms As New MemoryStream(Encoding.UTF8.GetBytes(data))
 
-        Dim serializer As New DataContractJsonSerializer(instance.GetType())
+        Dim serializer As New DataContractJsonSerializer(GetType(T))
 
-        instance = CType(serializer.ReadObject(ms), T)
+        Dim instance As T = CType(serializer.ReadObject(ms), T)
 
         ms.Close()
         ms.Dispose()

@@ -72,8 +72,7 @@ Public Class OlEmail
         ' An Exchange sender's stored address is not SMTP, so it is resolved through the Exchange
         ' user or distribution list. If that fails, the result is empty.
         If _EmailItem.SenderEmailType = "EX" Then
-            Dim senderAdress = _EmailItem.Sender
-            sendAdress = GetExchangeEmailAddress(senderAdress)
+            sendAdress = GetExchangeEmailAddress(_EmailItem.Sender)
         End If
 
         Return sendAdress
@@ -251,8 +250,7 @@ Public Class OlEmail
                 mailData.Filename = attachment.FileName
                 mailData.Type = "attachment"
                 mailData.INCD = incd
-                Dim bArray As Byte() = New Byte() {}
-                bArray = attachment.PropertyAccessor.GetProperty(PR_ATTACH_DATA_BIN)
+                Dim bArray As Byte() = attachment.PropertyAccessor.GetProperty(PR_ATTACH_DATA_BIN)
                 mailData.Data = Convert.ToBase64String(bArray)
                 updateMailDatas.Add(mailData)
             End If
@@ -274,13 +272,11 @@ Public Class OlEmail
         mailData.Filename = "mail.msg"
         mailData.Type = "attachment"
         mailData.INCD = incd
-        Dim bArray As Byte() = New Byte() {}
-
         ' Fixed file name in the temp folder, overwritten on each call and deleted once read.
         Dim tempFile = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "mail.msg")
 
         _EmailItem.SaveAs(tempFile, Microsoft.Office.Interop.Outlook.OlSaveAsType.olMSG)
-        bArray = IO.File.ReadAllBytes(tempFile)
+        Dim bArray As Byte() = IO.File.ReadAllBytes(tempFile)
 
         mailData.Data = Convert.ToBase64String(bArray)
 

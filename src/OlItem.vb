@@ -155,7 +155,6 @@ Public Class OlAction
 
     Public Sub MoveToEurekaFolder()
         Try
-            Dim app = Globals.EurekaAddIn.Application
             ' Move returns the moved item, so the field is reassigned and later writes go to the
             ' copy in the folder.
             _ActionItem = _ActionItem.Move(OutlookUtils.GetAppointementFolder(OlFolders.AppointmentFolder))

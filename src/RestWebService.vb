@@ -31,7 +31,6 @@ Public Class RestWebService
         Dim request As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
         request.Timeout = 300000
         request.Method = method
-        request.ContentType = "application/json; charset=utf-8"
         request.ContentType = contentType
         request.ContentLength = postDataInBytes.Length
         request.Headers.Add("UUID", uuid)
@@ -42,7 +41,7 @@ Public Class RestWebService
 
         If Not data Is String.Empty Then
             Dim requestStream As Stream = request.GetRequestStream()
-            requestStream.Write(postDataInBytes.ToArray(), 0, postDataInBytes.Length)
+            requestStream.Write(postDataInBytes, 0, postDataInBytes.Length)
             requestStream.Close()
             requestStream.Dispose()
         End If

@@ -86,11 +86,9 @@ Public Class Ribbon
     End Sub
 
     ''' <summary>
-    ''' The result is Boolean but returned as Object. The last logged error is shown in place of the
-    ''' generic connection message when there is one.
+    ''' The last logged error is shown in place of the generic connection message when there is one.
     ''' </summary>
-    Private Function Login()
-        Dim serveurUrl = ApplicationUtils.GetServeurUrl()
+    Private Function Login() As Boolean
         Dim ret As Boolean = Synchro.LoginIfNotLogged(True)
         If ret = False Then
             Dim msg As String = Messages.txtErrConnection
@@ -176,7 +174,6 @@ Public Class Ribbon
     End Sub
 
     Public Sub BtnEditTask_Click(control As IRibbonControl)
-        Dim explorer As Outlook.Explorer = Globals.EurekaAddIn.Application.ActiveExplorer()
         Dim selection As Outlook.Selection = OutlookUtils.GetSelection(control)
         If selection IsNot Nothing AndAlso selection.Count > 0 Then
             ' Only the first selected item is looked at.
@@ -244,7 +241,6 @@ Public Class Ribbon
     Public Function GetEditTaskVisible(control As IRibbonControl)
         Dim res As Boolean = False
         If _PlanningInterneVisible Then
-            Dim explorer As Outlook.Explorer = Globals.EurekaAddIn.Application.ActiveExplorer()
             Dim selection As Outlook.Selection = OutlookUtils.GetSelection(control)
             If selection IsNot Nothing AndAlso selection.Count > 0 Then
                 res = OlTache.IsEurekaTache(selection(1))
@@ -257,7 +253,6 @@ Public Class Ribbon
     ''' Dialogs take the main window of the Outlook process as their owner.
     ''' </summary>
     Private Function GetWindowHandle()
-        Dim outlookApplication As Outlook.Application = Globals.EurekaAddIn.Application
         Dim handle As IntPtr = System.Diagnostics.Process.GetCurrentProcess().MainWindowHandle
         ' Without a main window (Mono gives 0), the dialogs are shown without an owner.
         If handle = IntPtr.Zero Then Return Nothing

@@ -27,7 +27,7 @@ Public Class Synchro
     ''' and raises nothing. With fewer than 20 elements every element raises. Callers call it only
     ''' inside a loop over the list, so pNbElements is at least 1.
     ''' </summary>
-    Private Shared Function ReportProgress(ByVal pName As String, ByVal pCurrentElementIndex As Integer, ByVal pNbElements As Integer) As Object
+    Private Shared Function ReportProgress(ByVal pName As String, ByVal pCurrentElementIndex As Integer, ByVal pNbElements As Integer) As Integer
 
         Dim wPrevPercentage As Integer = CInt(((pCurrentElementIndex - 1) * 20) / pNbElements)
         Dim wPercentage As Integer = CInt((pCurrentElementIndex * 20) / pNbElements)
@@ -738,7 +738,7 @@ Public Class Synchro
     Private Shared Sub SynchroClientsFromERP(ByVal serverName As String)
 
         ' Synchonisation des clients
-        Dim wResponseGetClients As Global.OutlookAddIn.ResponseGetClients = WebServicesErp.GetClients(serverName)
+        Dim wResponseGetClients As ResponseGetClients = WebServicesErp.GetClients(serverName)
         If (Not wResponseGetClients Is Nothing) Then
 
             Dim wOutlookContacts As Microsoft.Office.Interop.Outlook.ContactItem() = CallGetContactItems()
@@ -954,8 +954,7 @@ Public Class Synchro
 
     Public Shared Function DoSynchroCalendrier() As Boolean
 
-        Dim wResult As Boolean = Synchro.SynchroCalendrier()
-        Return wResult
+        Return Synchro.SynchroCalendrier()
 
     End Function
 

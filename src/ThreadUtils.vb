@@ -9,7 +9,6 @@ Public Class ThreadUtils
     Private _BackgroundWorker As BackgroundWorker = Nothing
     Private _IsRunning As Boolean = False
     Private Shared ReadOnly _Lock As New Object()
-    Private _TimeoutInSecond As Integer = 30
     Private _NbRetryMax As Integer = 10
     Private _CounterNbRetry As Integer = 0
 
