@@ -516,9 +516,7 @@ Public Class Synchro
             For Each wAction In wResponseGetActions.Actions
 
                 wActionIndex = wActionIndex + 1
-                ' Phase ids sent with OnProgress: "1" actions to the ERP, "2" actions from the
-                ' ERP, "3" clients from the ERP, "4" contacts to the ERP.
-                ReportProgress("2", wActionIndex, wResponseGetActions.Actions.Count)
+                ReportProgress(SynchronizationStep.SalesInitiativesRetreiving, wActionIndex, wResponseGetActions.Actions.Count)
 
                 CallOlActionUpdate(wAction, wOutlookAppointmentItems, wComptesRendus, wActionTexte)
 
@@ -562,8 +560,7 @@ Public Class Synchro
             Dim wTacheIndex As Integer = 0
             For Each wTache In wResponseGetCalendrier.Taches
                 wTacheIndex = wTacheIndex + 1
-                ' The task pass reports as "0"; the other passes use "1" to "4".
-                ReportProgress(0, wTacheIndex, wResponseGetCalendrier.Taches.Count)
+                ReportProgress(SynchronizationStep.TasksRetreiving, wTacheIndex, wResponseGetCalendrier.Taches.Count)
                 CallOlTacheUpdate(wTache, wOutlookAppointmentItems)
 
                 ' Pauses 100 ms after every task, so 300 tasks add 30 seconds to the pass.
@@ -610,7 +607,7 @@ Public Class Synchro
         For Each outlookAppointment In wOutlookAppointmentItems
 
             wActionIndex = wActionIndex + 1
-            ReportProgress("1", wActionIndex, wOutlookAppointmentItems.Count)
+            ReportProgress(SynchronizationStep.SalesInitiativesSynchronization, wActionIndex, wOutlookAppointmentItems.Count)
 
             Dim wAction As Action = CallOlActionFind(outlookAppointment, wResponseGetActions.Actions)
 
@@ -720,7 +717,7 @@ Public Class Synchro
         For Each wOutlookContact In wOutlookContacts
 
             wContactIndex = wContactIndex + 1
-            ReportProgress("4", wContactIndex, wOutlookContacts.Count)
+            ReportProgress(SynchronizationStep.CustomersSynchronization, wContactIndex, wOutlookContacts.Count)
 
             Dim wClient As Client = CallOlClientFind(wOutlookContact, wResponseGetClients.Clients)
             If (wClient Is Nothing) Then
@@ -748,7 +745,7 @@ Public Class Synchro
             For Each wClient As Client In wResponseGetClients.Clients
 
                 wClientIndex = wClientIndex + 1
-                ReportProgress("3", wClientIndex, wResponseGetClients.Clients.Count)
+                ReportProgress(SynchronizationStep.CustomersRetreiving, wClientIndex, wResponseGetClients.Clients.Count)
 
                 CallOlClientUpdate(wClient, wOutlookContacts)
 
