@@ -154,7 +154,7 @@ Partial Public Class ContactErpForm
     ''' This handles ItemCheck, which fires before the check state changes, so the new state comes
     ''' from e.NewValue and the clicked row is not yet Checked.
     ''' </summary>
-    Private Sub lstView_ItemChecked(sender As Object, e As System.Windows.Forms.ItemCheckEventArgs) Handles lstView.ItemCheck
+    Private Sub lstView_ItemCheck(sender As Object, e As System.Windows.Forms.ItemCheckEventArgs) Handles lstView.ItemCheck
 
         Dim appItem As Outlook.AppointmentItem = Globals.EurekaAddIn.Application.ActiveInspector.CurrentItem
         For Each lvItem As ListViewItem In lstView.Items

@@ -75,7 +75,7 @@ Partial Public NotInheritable Class EurekaAddIn
         End If
     End Sub
 
-    Public Sub CurrentExplorer_Event() Handles _CurrentExplorer.FolderSwitch
+    Public Sub CurrentExplorer_FolderSwitch() Handles _CurrentExplorer.FolderSwitch
 
         ' The ribbon is Nothing until Office requests it, so a folder switch before then is
         ' skipped.
@@ -83,7 +83,7 @@ Partial Public NotInheritable Class EurekaAddIn
 
     End Sub
 
-    Public Sub Inspectors_NewExplorer() Handles _Explorers.NewExplorer
+    Public Sub Explorers_NewExplorer() Handles _Explorers.NewExplorer
 
 
     End Sub
