@@ -109,7 +109,7 @@ Public Class OlEmail
         Return rslt
     End Function
 
-    Public Function GetExchangeEmailAddress(addressEntry As Outlook.AddressEntry)
+    Public Function GetExchangeEmailAddress(addressEntry As Outlook.AddressEntry) As String
         Dim rslt As String = String.Empty
         If addressEntry IsNot Nothing Then
             If addressEntry.AddressEntryUserType = Outlook.OlAddressEntryUserType.olExchangeUserAddressEntry Then
@@ -266,7 +266,7 @@ Public Class OlEmail
         Return updateMailDatas
     End Function
 
-    Public Function GetMSGFile(incd As String)
+    Public Function GetMSGFile(incd As String) As UpdateMailData
         Dim mailData = New UpdateMailData()
         mailData.MailId = GetMailId()
         mailData.Filename = "mail.msg"

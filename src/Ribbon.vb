@@ -210,27 +210,27 @@ Public Class Ribbon
         dlg.ShowDialog(GetWindowHandle())
     End Sub
 
-    Public Function GetSynchroniseVisible(control As IRibbonControl)
+    Public Function GetSynchroniseVisible(control As IRibbonControl) As Boolean
         Return _PlanningInterneVisible Or _ActionsCommercialesVisible
     End Function
 
-    Public Function GetSaveEmailVisible(control As IRibbonControl)
+    Public Function GetSaveEmailVisible(control As IRibbonControl) As Boolean
         Return _CRMVisible
     End Function
 
-    Public Function GetGroupEurekaAppointmentVisible(control As IRibbonControl)
+    Public Function GetGroupEurekaAppointmentVisible(control As IRibbonControl) As Boolean
         Return _ActionsCommercialesVisible OrElse _PlanningInterneVisible
     End Function
 
-    Public Function GetNewAppointmentVisible(control As IRibbonControl)
+    Public Function GetNewAppointmentVisible(control As IRibbonControl) As Boolean
         Return _ActionsCommercialesVisible
     End Function
 
-    Public Function GetNewTasktVisible(control As IRibbonControl)
+    Public Function GetNewTasktVisible(control As IRibbonControl) As Boolean
         Return _PlanningInterneVisible
     End Function
 
-    Public Function GetPlanningInterneVisible(control As IRibbonControl)
+    Public Function GetPlanningInterneVisible(control As IRibbonControl) As Boolean
         Return _PlanningInterneVisible
     End Function
 
@@ -238,7 +238,7 @@ Public Class Ribbon
     ''' Office calls this again on each ribbon refresh. Only the first selected item decides the
     ''' result.
     ''' </summary>
-    Public Function GetEditTaskVisible(control As IRibbonControl)
+    Public Function GetEditTaskVisible(control As IRibbonControl) As Boolean
         Dim res As Boolean = False
         If _PlanningInterneVisible Then
             Dim selection As Outlook.Selection = OutlookUtils.GetSelection(control)
@@ -252,7 +252,7 @@ Public Class Ribbon
     ''' <summary>
     ''' Dialogs take the main window of the Outlook process as their owner.
     ''' </summary>
-    Private Function GetWindowHandle()
+    Private Function GetWindowHandle() As IWin32Window
         Dim handle As IntPtr = System.Diagnostics.Process.GetCurrentProcess().MainWindowHandle
         ' Without a main window (Mono gives 0), the dialogs are shown without an owner.
         If handle = IntPtr.Zero Then Return Nothing
