@@ -654,9 +654,6 @@ Public Class Synchro
                 ' NumAction is left untouched.
                 If (Not (String.IsNullOrEmpty(wNumAction) OrElse wAction2.EstSynchronisee)) Then
                     ' Si l'action n'est pas synchronisée alors il faut la mettre à jour dans Sage 
-                    Dim wAction3 As Action = CallOlActionToAction(outlookAppointment)
-                    ConversionUtils.SecureConvertDateTime(wAction3.DateModification, wAction3.HeureModification)
-                    ConversionUtils.SecureConvertDateTime(wAction.DateModification, wAction.HeureModification)
 
                     If (Not WebServicesErp.UpdateAction(serverName, wAction2) Is Nothing) Then
 
@@ -840,7 +837,6 @@ Public Class Synchro
             ' Récupération des codes action (synchro premier appel)
             Dim response As ResponseGetActionCodes = WebServicesErp.GetActionCodes(wServeurUrl)
             If (response IsNot Nothing) Then
-                loginOK = True
                 CachedDataManager.GetInstance().ActionsCodes = response.ActionCodes
             End If
         End If
